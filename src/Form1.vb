@@ -104,7 +104,11 @@ Public Class Form1
                 ' mod counts only if its folder holds up-mod.ini.
                 If CurModStr <> "<None>" And CurModStr <> Nothing And My.Computer.FileSystem.FileExists(GameDir & "\Mods\" & CurModStr & "\up-mod.ini") Then ModValid = True
             Else
-                CurModStr = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.1", "ModNameDir", "<None>").ToString
+                ' The key is closed after the read: Mono keeps the values of a key that is left open, so a
+                ' later read would miss the choice that the Mod Manager has just stored.
+                Using ModKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.1")
+                    CurModStr = ModKey.GetValue("ModNameDir", "<None>").ToString
+                End Using
                 If CurModStr <> "<None>" And CurModStr <> Nothing And My.Computer.FileSystem.FileExists(GameDir & "\Mods\" & CurModStr & "\up-mod.ini") Then ModValid = True
             End If
 
