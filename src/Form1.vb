@@ -50,6 +50,8 @@ Public Class Form1
         ' CheckInstall must run first because it sets GameDir, which CheckCurrentMod uses to find
         ' the mod folder.
         CheckInstall()
+        ' A bad install has closed the form by now, and a closed form can give no graphics below.
+        If Me.IsDisposed Then Exit Sub
         Dim args As ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
         ' Arguments are rejoined with single spaces and without their original quotes. This string
         ' is also what gets passed on to the game.
@@ -69,9 +71,10 @@ Public Class Form1
         Dim ExeHashStr As String = "data2\empires_up.dat"
         Dim ExeHashInt As Int32 = 12003
         ' A missing key or value converts to 0, which never matches ExeHashInt, so both cases give
-        ' the "not installed" message.
+        ' the "not installed" message. For GameDir a missing key gives Nothing, which Convert.ToString
+        ' turns into "".
         Dim curGamever As Object = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.1", "Ver", 0)
-        GameDir = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.0", "EXE Path", "<>").ToString
+        GameDir = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.0", "EXE Path", "<>"))
         If Convert.ToUInt32(curGamever) <> ExeHashInt Then
             MsgBox("UPatch HD not installed or unsupported version!", vbExclamation)
             Me.Close()

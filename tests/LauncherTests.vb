@@ -106,6 +106,10 @@ Public Class LauncherTests
 
     <Fact>
     Public Sub StartShowsItsMessageAndClosesOnABadInstall()
+        ' The launcher closes without an unhandled error behind its message.
+        Dim errors As New List(Of Exception)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, ev) errors.Add(ev.Exception)
+        AddHandler Application.ThreadException, onError
         SetGameValue(Microsoft.Win32.Registry.LocalMachine, "Ver", 12002)
         Dim form As Form1 = Nothing
         Dim boxes As List(Of Form) = AnsweringModals(Sub() form = Launch())
@@ -117,6 +121,8 @@ Public Class LauncherTests
         boxes = AnsweringModals(Sub() form = Launch())
         Assert.EndsWith("not found or installation corrupted!", MessageText(boxes.Single()))
         Assert.True(form.IsDisposed)
+        RemoveHandler Application.ThreadException, onError
+        Assert.Empty(errors)
     End Sub
 
     <Fact>
