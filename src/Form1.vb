@@ -95,10 +95,10 @@ Public Class Form1
         If Not CLMod Then
             Dim CurModStr As String = "<None>"
             ModValid = False
-            ' The mod name is the text between the first "<" and the first ">", e.g. "-x <MyMod>"
-            ' gives "MyMod". An empty "<>" gives "" and leaves ModValid False.
+            ' The mod name is the text between the first "<" and the first ">" after it, e.g.
+            ' "-x <MyMod>" gives "MyMod". An empty "<>" gives "" and leaves ModValid False.
             Dim lidx As Integer = fullcommandline.IndexOf("<")
-            Dim ridx As Integer = fullcommandline.IndexOf(">")
+            Dim ridx As Integer = fullcommandline.IndexOf(">", lidx + 1)
 
             If lidx <> -1 And ridx <> -1 Then
                 CLMod = True
