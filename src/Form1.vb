@@ -150,6 +150,7 @@ Public Class Form1
         Try
             Process.Start(LauncherProc)
         Catch ex As Exception
+            MsgBox(ex.Message, vbExclamation)
         End Try
     End Sub
 
@@ -199,6 +200,9 @@ Public Class Form1
         Try
             Process.Start(LauncherProc).WaitForExit()
             FlushMouseMessages()
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Process.Start raises this when the mod manager cannot be started.
+            MsgBox(ex.Message, vbExclamation)
         Catch ex As Exception
         End Try
     End Sub
