@@ -402,21 +402,24 @@ Public Class Form1
         Dim nY As Integer = CInt(tY * (DPIScaleFactor))
 
         Dim g As Graphics = e.Graphics
-        Dim TextAlignment As New StringFormat
-        TextAlignment.Alignment = StringAlignment.Center
-        ' The shadow goes first, one pixel down and right, so the red text lands on top.
-        g.DrawString(ModText, New Font("Palatino Linotype", 11, FontStyle.Bold), New SolidBrush(Color.Black), nX + 1, nY + 1, TextAlignment) 'shadow
-        g.DrawString(ModText, New Font("Palatino Linotype", 11, FontStyle.Bold), New SolidBrush(Color.FromArgb(255, 34, 52)), nX, nY, TextAlignment) 'text
+        ' The format, font and brushes are disposed after the paint, so no repaint leaves GDI objects
+        ' behind.
+        Using TextAlignment As New StringFormat, ModFont As New Font("Palatino Linotype", 11, FontStyle.Bold), ShadowBrush As New SolidBrush(Color.Black), ModBrush As New SolidBrush(Color.FromArgb(255, 34, 52))
+            TextAlignment.Alignment = StringAlignment.Center
+            ' The shadow goes first, one pixel down and right, so the red text lands on top.
+            g.DrawString(ModText, ModFont, ShadowBrush, nX + 1, nY + 1, TextAlignment) 'shadow
+            g.DrawString(ModText, ModFont, ModBrush, nX, nY, TextAlignment) 'text
 
-        ' Black copy of each caption, drawn on the form under the transparent button, offset by
-        ' 4,13 and scaled. At 120 DPI that is 5,16.25, so it sits behind the button's own white
-        ' text.
-        g.DrawString(PlayBtn.Text, PlayBtn.Font, New SolidBrush(Color.Black), PlayBtn.Location.X + (4 * (DPIScaleFactor)), PlayBtn.Location.Y + (13 * (DPIScaleFactor)))
-        g.DrawString(SettingsBtn.Text, SettingsBtn.Font, New SolidBrush(Color.Black), SettingsBtn.Location.X + (4 * (DPIScaleFactor)), SettingsBtn.Location.Y + (13 * (DPIScaleFactor)))
-        g.DrawString(ModManBtn.Text, ModManBtn.Font, New SolidBrush(Color.Black), ModManBtn.Location.X + (4 * (DPIScaleFactor)), ModManBtn.Location.Y + (13 * (DPIScaleFactor)))
-        g.DrawString(HelpBtn.Text, HelpBtn.Font, New SolidBrush(Color.Black), HelpBtn.Location.X + (4 * (DPIScaleFactor)), HelpBtn.Location.Y + (13 * (DPIScaleFactor)))
-        g.DrawString(AboutBtn.Text, AboutBtn.Font, New SolidBrush(Color.Black), AboutBtn.Location.X + (4 * (DPIScaleFactor)), AboutBtn.Location.Y + (13 * (DPIScaleFactor)))
-        g.DrawString(ExitBtn.Text, ExitBtn.Font, New SolidBrush(Color.Black), ExitBtn.Location.X + (4 * (DPIScaleFactor)), ExitBtn.Location.Y + (13 * (DPIScaleFactor)))
+            ' Black copy of each caption, drawn on the form under the transparent button, offset by
+            ' 4,13 and scaled. At 120 DPI that is 5,16.25, so it sits behind the button's own white
+            ' text.
+            g.DrawString(PlayBtn.Text, PlayBtn.Font, ShadowBrush, PlayBtn.Location.X + (4 * (DPIScaleFactor)), PlayBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(SettingsBtn.Text, SettingsBtn.Font, ShadowBrush, SettingsBtn.Location.X + (4 * (DPIScaleFactor)), SettingsBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(ModManBtn.Text, ModManBtn.Font, ShadowBrush, ModManBtn.Location.X + (4 * (DPIScaleFactor)), ModManBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(HelpBtn.Text, HelpBtn.Font, ShadowBrush, HelpBtn.Location.X + (4 * (DPIScaleFactor)), HelpBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(AboutBtn.Text, AboutBtn.Font, ShadowBrush, AboutBtn.Location.X + (4 * (DPIScaleFactor)), AboutBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(ExitBtn.Text, ExitBtn.Font, ShadowBrush, ExitBtn.Location.X + (4 * (DPIScaleFactor)), ExitBtn.Location.Y + (13 * (DPIScaleFactor)))
+        End Using
     End Sub
 
 End Class
