@@ -1,5 +1,4 @@
 Imports System.Collections.ObjectModel
-Imports System.Runtime.CompilerServices
 Imports System.Threading
 Imports System.Runtime.InteropServices
 
@@ -141,7 +140,6 @@ Public Class Form1
 
     Public Sub StartGameExe()
         Dim LauncherProc As ProcessStartInfo = New ProcessStartInfo
-        Dim test As New Process
 
         LauncherProc.UseShellExecute = True
         LauncherProc.FileName = GameDir & "\empiresx.exe"
@@ -156,7 +154,6 @@ Public Class Form1
 
     Public Sub StartSettings()
         Dim LauncherProc As ProcessStartInfo = New ProcessStartInfo
-        Dim test As New Process
 
         With LauncherProc
             .UseShellExecute = True
@@ -182,7 +179,6 @@ Public Class Form1
 
     Public Sub StartModMan()
         Dim LauncherProc As ProcessStartInfo = New ProcessStartInfo
-        Dim test As New Process
         Dim arguments As String = ""
         If CLMod Then
             ' /CLM tells the mod manager whether the active mod was fixed on the command line.
