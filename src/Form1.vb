@@ -67,18 +67,18 @@ Public Class Form1
     End Sub
 
     Public Sub CheckInstall()
-        Dim ExeHashStr As String = "data2\empires_up.dat"
-        Dim ExeHashInt As Int32 = 12003
-        ' A missing key or value converts to 0, which never matches ExeHashInt, so both cases give
-        ' the "not installed" message. For GameDir a missing key gives Nothing, which Convert.ToString
-        ' turns into "".
+        Dim PatchDataFile As String = "data2\empires_up.dat"
+        Dim SupportedVersion As Int32 = 12003
+        ' A missing key or value converts to 0, which never matches SupportedVersion, so both cases
+        ' give the "not installed" message. For GameDir a missing key gives Nothing, which
+        ' Convert.ToString turns into "".
         Dim curGamever As Object = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.1", "Ver", 0)
         GameDir = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Microsoft Games\Age of Empires Expansion\1.0", "EXE Path", "<>"))
-        If Convert.ToUInt32(curGamever) <> ExeHashInt Then
+        If Convert.ToUInt32(curGamever) <> SupportedVersion Then
             MsgBox("UPatch HD not installed or unsupported version!", vbExclamation)
             Me.Close()
         ElseIf Not (My.Computer.FileSystem.FileExists(GameDir & "\empiresx.exe") And
-               My.Computer.FileSystem.FileExists(GameDir & "\" & ExeHashStr) And
+               My.Computer.FileSystem.FileExists(GameDir & "\" & PatchDataFile) And
                My.Computer.FileSystem.FileExists(SettingsExe) And
                My.Computer.FileSystem.FileExists(GameDir & "\gamex\setup.bin") And
                My.Computer.FileSystem.FileExists(GameDir & "\gamex\launcher.bin")) Then
