@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 
 Public Class Form1
 
-    Private HelpForm As New Form2
+    Private AboutForm As New Form2
     Private DisplayForm As New Form3
     Private GameDir As String
     Private ModText As String
@@ -358,7 +358,7 @@ Public Class Form1
         Threading.Thread.Sleep(150)
         ' A form shown with ShowDialog is hidden, not disposed, on close, so the same Form2 can be
         ' shown again.
-        HelpForm.ShowDialog()
+        AboutForm.ShowDialog()
     End Sub
 
     Private Sub HelpBtn_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles HelpBtn.MouseDown
