@@ -9,7 +9,7 @@ Public Class Form1
     Private GameDir As String
     Private ModText As String
     Private SettingsExe As String = "Setup.exe"
-    Private Nostrup As Boolean = True
+    Private PlayStartsGame As Boolean = True
     Private fullcommandline As String = ""
     Private ModValid As Boolean
     Private CLMod As Boolean
@@ -208,8 +208,9 @@ Public Class Form1
         ' Audio.Play returns at once. The pause gives the sound time to play before the form
         ' closes.
         Thread.Sleep(400)
-        ' When Nostrup is False, Form3 is shown instead and the game is not started from here.
-        If Nostrup Then
+        ' When PlayStartsGame is False, Form3 is shown instead and the game is not started from
+        ' here.
+        If PlayStartsGame Then
             StartGameExe()
             Me.Close()
         Else
