@@ -395,8 +395,8 @@ Public Class Form1
 
         ' The anchor is given in 96-DPI pixels and scaled. At 120 DPI, 410*1.25 = 512.5, which
         ' CInt rounds to even, giving 512, and 525*1.25 gives 656.
-        Dim nX As Integer = CInt(tX * (DPIScaleFactor))
-        Dim nY As Integer = CInt(tY * (DPIScaleFactor))
+        Dim nX As Integer = CInt(tX * DPIScaleFactor)
+        Dim nY As Integer = CInt(tY * DPIScaleFactor)
 
         Dim g As Graphics = e.Graphics
         ' The format, font and brushes are disposed after the paint, so no repaint leaves GDI objects
@@ -410,12 +410,12 @@ Public Class Form1
             ' Black copy of each caption, drawn on the form under the transparent button, offset by
             ' 4,13 and scaled. At 120 DPI that is 5,16.25, so it sits behind the button's own white
             ' text.
-            g.DrawString(PlayBtn.Text, PlayBtn.Font, ShadowBrush, PlayBtn.Location.X + (4 * (DPIScaleFactor)), PlayBtn.Location.Y + (13 * (DPIScaleFactor)))
-            g.DrawString(SettingsBtn.Text, SettingsBtn.Font, ShadowBrush, SettingsBtn.Location.X + (4 * (DPIScaleFactor)), SettingsBtn.Location.Y + (13 * (DPIScaleFactor)))
-            g.DrawString(ModManBtn.Text, ModManBtn.Font, ShadowBrush, ModManBtn.Location.X + (4 * (DPIScaleFactor)), ModManBtn.Location.Y + (13 * (DPIScaleFactor)))
-            g.DrawString(HelpBtn.Text, HelpBtn.Font, ShadowBrush, HelpBtn.Location.X + (4 * (DPIScaleFactor)), HelpBtn.Location.Y + (13 * (DPIScaleFactor)))
-            g.DrawString(AboutBtn.Text, AboutBtn.Font, ShadowBrush, AboutBtn.Location.X + (4 * (DPIScaleFactor)), AboutBtn.Location.Y + (13 * (DPIScaleFactor)))
-            g.DrawString(ExitBtn.Text, ExitBtn.Font, ShadowBrush, ExitBtn.Location.X + (4 * (DPIScaleFactor)), ExitBtn.Location.Y + (13 * (DPIScaleFactor)))
+            g.DrawString(PlayBtn.Text, PlayBtn.Font, ShadowBrush, PlayBtn.Location.X + (4 * DPIScaleFactor), PlayBtn.Location.Y + (13 * DPIScaleFactor))
+            g.DrawString(SettingsBtn.Text, SettingsBtn.Font, ShadowBrush, SettingsBtn.Location.X + (4 * DPIScaleFactor), SettingsBtn.Location.Y + (13 * DPIScaleFactor))
+            g.DrawString(ModManBtn.Text, ModManBtn.Font, ShadowBrush, ModManBtn.Location.X + (4 * DPIScaleFactor), ModManBtn.Location.Y + (13 * DPIScaleFactor))
+            g.DrawString(HelpBtn.Text, HelpBtn.Font, ShadowBrush, HelpBtn.Location.X + (4 * DPIScaleFactor), HelpBtn.Location.Y + (13 * DPIScaleFactor))
+            g.DrawString(AboutBtn.Text, AboutBtn.Font, ShadowBrush, AboutBtn.Location.X + (4 * DPIScaleFactor), AboutBtn.Location.Y + (13 * DPIScaleFactor))
+            g.DrawString(ExitBtn.Text, ExitBtn.Font, ShadowBrush, ExitBtn.Location.X + (4 * DPIScaleFactor), ExitBtn.Location.Y + (13 * DPIScaleFactor))
         End Using
     End Sub
 
